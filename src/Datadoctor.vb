@@ -50,6 +50,8 @@ Public Class Datadoctor
     ''' already loaded.
     ''' </summary>
     Private Sub LoadNationality()
+        ' A repeated old code keeps its first pair: its later Add throws and is skipped.
+        On Error Resume Next
         dicSCTH_Nationality.Clear()
         ' Each pair is old code to new code. Codes are kept as four-character zero-padded strings.
         dicSCTH_Nationality.Add("0054", "0213")
