@@ -388,7 +388,9 @@ Public Class Datadoctor
             Dim exeCMD As Integer = objDataOperation.ExecNonQuery(strQ)
 
             ' The column is INT, so SQL Server converts the NVarChar parameters to numbers before
-            ' comparing. For example, the pair "0054" -> "0213" rewrites rows holding 54 to 213.
+            ' comparing. For example, the pair "0054" -> "0213" first marks rows holding 54 as -213,
+            ' and the second pass below turns -213 into 213, so a new code that is also a later
+            ' pair's old code is not converted twice.
             ' If the column was only just added, every row is NULL and no row matches.
             For Each pair In dicSCTH_Nationality
 
@@ -397,8 +399,14 @@ Public Class Datadoctor
                 objDataOperation.ClearParameters()
                 strQ = "Update crbank_tran set country_id = @GiataCodeFrom where country_id = @SCTHCode"
                 objDataOperation.AddParameter("@SCTHCode", SqlDbType.NVarChar, eZeeDataType.COUNTRY_SIZE, pair.Key)
-                objDataOperation.AddParameter("@GiataCodeFrom", SqlDbType.NVarChar, eZeeDataType.COUNTRY_SIZE, pair.Value)
+                objDataOperation.AddParameter("@GiataCodeFrom", SqlDbType.NVarChar, eZeeDataType.COUNTRY_SIZE, -CInt(pair.Value))
                 Dim exeCMDCopy As Integer = objDataOperation.ExecNonQuery(strQ)
+            Next
+            For Each pair In dicSCTH_Nationality
+                objDataOperation.ClearParameters()
+                objDataOperation.AddParameter("@SCTHCode", SqlDbType.NVarChar, eZeeDataType.COUNTRY_SIZE, -CInt(pair.Value))
+                objDataOperation.AddParameter("@GiataCodeFrom", SqlDbType.NVarChar, eZeeDataType.COUNTRY_SIZE, pair.Value)
+                objDataOperation.ExecNonQuery(strQ)
             Next
 
             ' First bundled script runs in the database chosen in connection().
@@ -423,6 +431,9 @@ Public Class Datadoctor
             ' Each row is compared with its own mybankid column, and matching rows are set to 0.
             strQ = "IF COL_LENGTH('dbo.crbank_tran','Scth_bank_id') IS NOT NULL Update crbank_tran set Scth_bank_id = 0 where Scth_bank_id = mybankid"
             Dim exeCMD3 As Integer = objDataOperation.ExecNonQuery(strQ)
+            If objDataOperation.ErrorMessage <> "" Then
+                Throw New Exception(objDataOperation.ErrorMessage)
+            End If
 
             Dim ExtraResult As MsgBoxResult = MsgBox("Extra ForignX Script executed successfully", MsgBoxStyle.Information)
 
@@ -444,6 +455,7 @@ Public Class Datadoctor
     ''' </summary>
     Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim blnflg As Boolean = Me.connection()
+        btnExecute.Enabled = blnflg
         Call LoadNationality()
     End Sub
 

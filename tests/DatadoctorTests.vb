@@ -112,10 +112,10 @@ Public Class DatadoctorTests
 
     <Fact>
     Public Sub J4_ExecuteRewritesCodesRunsBothScriptsAndResetsOwnBanks()
-        MakeServer(BankSql)
+        MakeServer(BankSql & " INSERT INTO crbank_tran VALUES (4, 0, 277);")
         mForm.Show()
         Assert.Equal(Success, Execute())
-        Assert.Equal("1|0|213;2|0|180;3|7|999", Run("datadoctor", "SELECT mybankid, Scth_bank_id, country_id FROM crbank_tran ORDER BY mybankid"))
+        Assert.Equal("1|0|213;2|0|180;3|7|999;4|0|137", Run("datadoctor", "SELECT mybankid, Scth_bank_id, country_id FROM crbank_tran ORDER BY mybankid"))
         For Each database In {"datadoctor", "datadoctor_WH"}
             Assert.Equal("1", Run(database, "SELECT COUNT(*) FROM pragma_table_info('bookingtransaction') WHERE name = 'country_id'"))
         Next
