@@ -3,14 +3,12 @@
 Namespace eZee.Data.Manager
 
     Public Class SQLConnection
-        Private mConnection As SqliteConnection
-
         Public Property ServerName As String
         Public Property DatabaseName As String
 
-        ''' <summary>Opens the database; throws when the server or the database is unknown.</summary>
+        ''' <summary>Checks that the database opens, as change_database does; throws when the server or the database is unknown.</summary>
         Public Sub Connect()
-            mConnection = eZeeCommonLib.eZeeDatabase.Open(ServerName, DatabaseName)
+            eZeeCommonLib.eZeeDatabase.Open(ServerName, DatabaseName).Dispose()
         End Sub
     End Class
 
