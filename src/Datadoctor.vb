@@ -385,7 +385,7 @@ Public Class Datadoctor
             ' instead of failing. The column is nullable, so existing rows get NULL and the ALTER
             ' needs no default.
             strQ = "IF COL_LENGTH('dbo.crbank_tran','country_id') IS NULL ALTER TABLE [dbo].[crbank_tran] ADD [country_id] [INT] NULL "
-            Dim exeCMD As Integer = objDataOperation.ExecNonQuery(strQ)
+            objDataOperation.ExecNonQuery(strQ)
 
             ' The column is INT, so SQL Server converts the NVarChar parameters to numbers before
             ' comparing. For example, the pair "0054" -> "0213" first marks rows holding 54 as -213,
@@ -400,7 +400,7 @@ Public Class Datadoctor
                 strQ = "Update crbank_tran set country_id = @GiataCodeFrom where country_id = @SCTHCode"
                 objDataOperation.AddParameter("@SCTHCode", SqlDbType.NVarChar, eZeeDataType.COUNTRY_SIZE, pair.Key)
                 objDataOperation.AddParameter("@GiataCodeFrom", SqlDbType.NVarChar, eZeeDataType.COUNTRY_SIZE, -CInt(pair.Value))
-                Dim exeCMDCopy As Integer = objDataOperation.ExecNonQuery(strQ)
+                objDataOperation.ExecNonQuery(strQ)
             Next
             For Each pair In dicSCTH_Nationality
                 objDataOperation.ClearParameters()
@@ -417,7 +417,7 @@ Public Class Datadoctor
             ' db_name_WH database. The trailing spaces keep the USE, the script text and anything
             ' appended from running together.
             strQ = My.Resources.FD_10166__Peldarel___insertbookingtransaction_
-            Dim exeCMD2 As Integer = objDataOperation.ExecNonQuery("use " & db_name_WH & " " & strQ & " ")
+            objDataOperation.ExecNonQuery("use " & db_name_WH & " " & strQ & " ")
 
             ' A non-empty ErrorMessage is raised as an exception. The Catch then shows it, and
             ' both success messages and the bank reset below are skipped.
@@ -430,15 +430,15 @@ Public Class Datadoctor
             ' Runs only where Scth_bank_id exists, so databases without it are left unchanged.
             ' Each row is compared with its own mybankid column, and matching rows are set to 0.
             strQ = "IF COL_LENGTH('dbo.crbank_tran','Scth_bank_id') IS NOT NULL Update crbank_tran set Scth_bank_id = 0 where Scth_bank_id = mybankid"
-            Dim exeCMD3 As Integer = objDataOperation.ExecNonQuery(strQ)
+            objDataOperation.ExecNonQuery(strQ)
             If objDataOperation.ErrorMessage <> "" Then
                 Throw New Exception(objDataOperation.ErrorMessage)
             End If
 
-            Dim ExtraResult As MsgBoxResult = MsgBox("Extra ForignX Script executed successfully", MsgBoxStyle.Information)
+            MsgBox("Extra ForignX Script executed successfully", MsgBoxStyle.Information)
 
         Catch ex As Exception
-            Dim result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
         Finally
             ' Only drops the local reference. No connection is closed here.
             objDataOperation = Nothing
@@ -454,8 +454,7 @@ Public Class Datadoctor
     ''' press Execute.
     ''' </summary>
     Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
-        Dim blnflg As Boolean = Me.connection()
-        btnExecute.Enabled = blnflg
+        btnExecute.Enabled = Me.connection()
         Call LoadNationality()
     End Sub
 
