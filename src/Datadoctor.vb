@@ -22,10 +22,10 @@ Public Class Datadoctor
     ''' </summary>
     Public Function connection() As Boolean
         Try
-            Dim xDbServerName As eZeeDatabase = New eZeeDatabase()
+            Dim xDatabase As eZeeDatabase = New eZeeDatabase()
             Dim xMachineSettings As New clsMachineSettings(enApplication.DATADOCTOR)
-            xDbServerName.ServerName = xMachineSettings._ServerName
-            xDbServerName.Connect()
+            xDatabase.ServerName = xMachineSettings._ServerName
+            xDatabase.Connect()
             eZeeDatabase.change_database(My.Settings.ConnectionDataDoctor) ' this database change for other database connection
 
             ' Second connection to the same server and database as above. Both values must stay in
