@@ -9,7 +9,7 @@ Public Class Datadoctor
 
     ''' <summary>
     ''' Maps a stored nationality code (key) to its replacement code (value). Filled once in
-    ''' Form1_Load and read only by btnExecute_Click.
+    ''' Datadoctor_Load and read only by btnExecute_Click.
     ''' </summary>
     Dim dicSCTH_Nationality As New Dictionary(Of String, String)
 #Region "Connection"
@@ -453,7 +453,7 @@ Public Class Datadoctor
     ''' Order matters: connect first, then fill the map. The map must be loaded before the user can
     ''' press Execute.
     ''' </summary>
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub Datadoctor_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         btnExecute.Enabled = Me.connection()
         Call LoadNationality()
     End Sub
