@@ -65,7 +65,7 @@ Public Class DatadoctorTests
     End Function
 
     <Fact>
-    Public Sub J1_StartShowsTheDatadoctorWindowWithExecute()
+    Public Sub StartShowsTheDatadoctorWindowWithExecute()
         MakeServer(BankSql)
         Dim app = CType(Activator.CreateInstance(GetType(Global.Datadoctor.Datadoctor).Assembly.GetType("Datadoctor.My.MyApplication"), True), WindowsFormsApplicationBase)
         Dim seen As String = Nothing
@@ -85,7 +85,7 @@ Public Class DatadoctorTests
     End Sub
 
     <Fact>
-    Public Sub J2_ConnectsToTheSettingsDatabaseOnThisMachinesServer()
+    Public Sub ConnectsToTheSettingsDatabaseOnThisMachinesServer()
         MakeServer(BankSql)
         Dim connected As Boolean
         Assert.Empty(Dialogs(Sub() connected = mForm.connection()))
@@ -94,7 +94,7 @@ Public Class DatadoctorTests
     End Sub
 
     <Fact>
-    Public Sub J2_UnknownServerShowsItsMessageOnceAndTheWindowStillOpens()
+    Public Sub UnknownServerShowsItsMessageOnceAndTheWindowStillOpens()
         Dim shown = Dialogs(Sub() mForm.Show())
         Assert.Equal(1, shown.Count)
         Assert.Contains(mServer, shown(0))
@@ -102,7 +102,7 @@ Public Class DatadoctorTests
     End Sub
 
     <Fact>
-    Public Sub J3_LoadKeepsTheFirstPairOfARepeatedOldCode()
+    Public Sub LoadKeepsTheFirstPairOfARepeatedOldCode()
         MakeServer(BankSql)
         Assert.Empty(Dialogs(Sub() mForm.Show()))
         Dim map = CType(mForm.GetType().GetField("dicSCTH_Nationality", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mForm), Dictionary(Of String, String))
@@ -111,7 +111,7 @@ Public Class DatadoctorTests
     End Sub
 
     <Fact>
-    Public Sub J4_ExecuteRewritesCodesRunsBothScriptsAndResetsOwnBanks()
+    Public Sub ExecuteRewritesCodesRunsBothScriptsAndResetsOwnBanks()
         MakeServer(BankSql & " INSERT INTO crbank_tran VALUES (4, 0, 277);")
         mForm.Show()
         Assert.Equal(Success, Execute())
@@ -122,7 +122,7 @@ Public Class DatadoctorTests
     End Sub
 
     <Fact>
-    Public Sub J4_AddsCountryIdWhereMissingAndASecondRunSkipsIt()
+    Public Sub AddsCountryIdWhereMissingAndASecondRunSkipsIt()
         MakeServer("CREATE TABLE crbank_tran (mybankid INT, Scth_bank_id INT); INSERT INTO crbank_tran VALUES (1, 5); CREATE TABLE bookingtransaction (bookingid INT);")
         mForm.Show()
         Assert.Equal(Success, Execute())
@@ -132,7 +132,7 @@ Public Class DatadoctorTests
     End Sub
 
     <Fact>
-    Public Sub J4_MissingWarehouseShowsOneErrorAndSkipsTheRest()
+    Public Sub MissingWarehouseShowsOneErrorAndSkipsTheRest()
         MakeServer(BankSql, warehouse:=False)
         mForm.Show()
         Dim shown = Execute()
@@ -142,7 +142,7 @@ Public Class DatadoctorTests
     End Sub
 
     <Fact>
-    Public Sub J4_WithoutScthBankIdTheBanksAreLeftUnchanged()
+    Public Sub WithoutScthBankIdTheBanksAreLeftUnchanged()
         MakeServer("CREATE TABLE crbank_tran (mybankid INT, country_id INT); INSERT INTO crbank_tran VALUES (5, 999); CREATE TABLE bookingtransaction (bookingid INT);")
         mForm.Show()
         Assert.Equal(Success, Execute())
